@@ -11,11 +11,11 @@ Namespace Cylaza.Mediware.CAS.Core
         End Sub
 
         ''' <summary>Sends the script to the browser after this full or partial postback; with OnReady it waits for the page to load.</summary>
-        Public Sub RunScript(ByVal _Page As System.Web.UI.Page, ByVal Script As String, ByVal OnReady As Boolean)
+        Public Sub RunScript(ByVal Page As System.Web.UI.Page, ByVal Script As String, ByVal OnReady As Boolean)
             If OnReady Then
                 Script = "$(function () {" & Script & "});"
             End If
-            System.Web.UI.ScriptManager.RegisterStartupScript(_Page, _Page.GetType(), Guid.NewGuid().ToString(), Script, True)
+            System.Web.UI.ScriptManager.RegisterStartupScript(Page, Page.GetType(), Guid.NewGuid().ToString(), Script, True)
         End Sub
 
         Public Function ConvertToDate(ByVal DateText As String, ByRef Result As Date, ByVal Format As String) As Boolean
