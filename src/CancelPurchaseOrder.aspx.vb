@@ -76,6 +76,7 @@ Public Class PharmacyStore_CancelPurchaseOrder
         Catch ex1 As Exception
             Dim _GenFun As New GenFunction
             _GenFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex1.Message & " Exception Path : " & Context.Current.Request.RawUrl & "", ex1, "", "")
+            _GenFun.RunScript(Me, "ShowError('Warning','" & HttpUtility.JavaScriptStringEncode(ex1.Message) & "')", False)
         End Try
     End Sub
 
@@ -152,6 +153,7 @@ Public Class PharmacyStore_CancelPurchaseOrder
         Catch ex1 As Exception
             Dim _GenFun As New GenFunction
             _GenFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex1.Message & " Exception Path : " & Context.Current.Request.RawUrl & "", ex1, "", "")
+            _GenFun.RunScript(Me, "ShowError('Warning','There is an Error')", False)
         End Try
 
     End Sub

@@ -23,7 +23,7 @@ Public Class CancelPurchaseOrderTests
 
     <Fact>
     Public Sub Search_ListsTheOrder_WithItsAmountRoundedToTheHospitalDecimals()
-        AddOrder(_Counter, "000101", Date.Today.AddDays(-2), _Supplier, 1234.5678D)
+        AddOrder(_Counter, "000101", Date.Today.AddDays(-2), AddSupplier("D'Souza & Sons " & _Counter), 1234.5678D)
         _Site.SignIn(_Counter)
         Query("UPDATE HOSPITAL_PARAM SET HP_DECIMALS = 3")
         Try
@@ -35,7 +35,7 @@ Public Class CancelPurchaseOrderTests
         Assert.Contains("> 1 </td>", _Row)
         Assert.Contains("> 000101 ", _Row)
         Assert.Contains("> " & Day(Date.Today.AddDays(-2)) & " </td>", _Row)
-        Assert.Contains("> Supplier " & _Counter & " </td>", _Row)
+        Assert.Contains("title='D&#39;Souza &amp; Sons " & _Counter & "'> D&#39;Souza &amp; Sons " & _Counter & " </td>", _Row)
         Assert.Contains("> 1,234.568 </td>", _Row)
     End Sub
 

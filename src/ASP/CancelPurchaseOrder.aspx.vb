@@ -414,8 +414,8 @@ Public Class pharmacystore_cancelpurchaseorder_aspx
         ' CDate throws on DBNull, so POD_DATE must be set on every row. The shown date is always
         ' formatted "dd/MM/yyyy", whatever the culture.
         target.SetDataBoundString(0, System.Convert.ToString(New GenFunction().GetDateString(CDate(item.DataItem("POD_DATE")), "dd/MM/yyyy"), System.Globalization.CultureInfo.CurrentCulture))
-        target.SetDataBoundString(1, System.Convert.ToString(item.DataItem("SUC_NAME"), System.Globalization.CultureInfo.CurrentCulture))
-        target.SetDataBoundString(2, System.Convert.ToString(item.DataItem("SUC_NAME"), System.Globalization.CultureInfo.CurrentCulture))
+        target.SetDataBoundString(1, HttpUtility.HtmlEncode(System.Convert.ToString(item.DataItem("SUC_NAME"), System.Globalization.CultureInfo.CurrentCulture)))
+        target.SetDataBoundString(2, HttpUtility.HtmlEncode(System.Convert.ToString(item.DataItem("SUC_NAME"), System.Globalization.CultureInfo.CurrentCulture)))
         target.SetDataBoundString(3, System.Convert.ToString(Me.RoundAmount(item.DataItem("PON_AMOUNT")), System.Globalization.CultureInfo.CurrentCulture))
     End Sub
 
