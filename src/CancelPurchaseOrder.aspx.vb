@@ -82,7 +82,7 @@ Public Class PharmacyStore_CancelPurchaseOrder
 
     Protected Sub btSave_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btSave.Click
         Dim _PharmBLL As New PharmacyStoreBLL
-        Dim _POMaterList As New List(Of PurchaseOrderMasterDTO)
+        Dim _POMasterList As New List(Of PurchaseOrderMasterDTO)
         Dim _POMaster As PurchaseOrderMasterDTO
         Dim _ret As Object
         Dim i As Integer
@@ -125,7 +125,7 @@ Public Class PharmacyStore_CancelPurchaseOrder
                                     End If
                                     _POMaster.PODDATE = CType(.Items(i).FindControl("hidPodDate"), HtmlInputHidden).Value
                                     _POMaster.PONO = CType(.Items(i).FindControl("hdnPONo"), HtmlInputHidden).Value
-                                    _POMaterList.Add(_POMaster)
+                                    _POMasterList.Add(_POMaster)
                                 End If
                             End If
                         Else
@@ -137,7 +137,7 @@ Public Class PharmacyStore_CancelPurchaseOrder
 
                 _ret = New Object
 
-                _ret = New PharmacyStoreBLL().SavePurchaseOrderCancel(_POMaterList)
+                _ret = New PharmacyStoreBLL().SavePurchaseOrderCancel(_POMasterList)
 
                 If TypeOf (_ret) Is Boolean Then
                     If CBool(_ret) = True Then
