@@ -74,19 +74,16 @@ Public Class PharmacyStore_CancelPurchaseOrder
             End If
 
         Catch ex1 As Exception
-            Dim _GenFun As New GenFunction
             _GenFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex1.Message & " Exception Path : " & Context.Current.Request.RawUrl & "", ex1, "", "")
             _GenFun.RunScript(Me, "ShowError('Warning','" & HttpUtility.JavaScriptStringEncode(ex1.Message) & "')", False)
         End Try
     End Sub
 
     Protected Sub btSave_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btSave.Click
-        Dim _PharmBLL As New PharmacyStoreBLL
         Dim _POMasterList As New List(Of PurchaseOrderMasterDTO)
         Dim _POMaster As PurchaseOrderMasterDTO
         Dim _ret As Object
         Dim i As Integer
-        Dim _DataTable As New DataTable
         Dim _Valid As Boolean = False
         Try
             If rptPurchaseList.Items.Count > 0 Then
@@ -110,10 +107,7 @@ Public Class PharmacyStore_CancelPurchaseOrder
                                     Exit Sub
                                 Else
                                     _POMaster = New PurchaseOrderMasterDTO
-                                    Dim _Reason As New HtmlInputText
-                                    _Reason.Value = CType(.Items(i).FindControl("txtRemarks"), HtmlInputText).Value
-                                    _Reason.Value = _Reason.Value.Replace("'", "")
-                                    _POMaster.Reason = _Reason.Value
+                                    _POMaster.Reason = CType(.Items(i).FindControl("txtRemarks"), HtmlInputText).Value.Replace("'", "")
                                     _POMaster.US_CODE = Session("UserCode")
                                     _POMaster.POCSLNO = CType(.Items(i).FindControl("hdnPOcSlNo"), HtmlInputHidden).Value
                                     If CType(.Items(i).FindControl("chkCancel"), HtmlInputCheckBox).Checked = True Then
@@ -135,8 +129,6 @@ Public Class PharmacyStore_CancelPurchaseOrder
                     Next
                 End With
 
-                _ret = New Object
-
                 _ret = New PharmacyStoreBLL().SavePurchaseOrderCancel(_POMasterList)
 
                 If TypeOf (_ret) Is Boolean Then
@@ -151,7 +143,6 @@ Public Class PharmacyStore_CancelPurchaseOrder
                 _GenFun.RunScript(Me, "ShowError('Warning','Please select purchase orders')", False)
             End If
         Catch ex1 As Exception
-            Dim _GenFun As New GenFunction
             _GenFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex1.Message & " Exception Path : " & Context.Current.Request.RawUrl & "", ex1, "", "")
             _GenFun.RunScript(Me, "ShowError('Warning','There is an Error')", False)
         End Try
@@ -167,10 +158,8 @@ Public Class PharmacyStore_CancelPurchaseOrder
     End Function
 
     Protected Function RoundAmount(ByVal Input As Object) As String
-        Dim _HospParam As Integer = 2
-        _HospParam = New PharmacyStoreBLL().GetHospitalParam()
-        Dim _Return As String = FormatNumber(CDbl(Input), _HospParam)
-        Return _Return
+        Dim _HospParam As Integer = New PharmacyStoreBLL().GetHospitalParam()
+        Return FormatNumber(CDbl(Input), _HospParam)
     End Function
 
     Protected Sub btnClose_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnClose.Click
