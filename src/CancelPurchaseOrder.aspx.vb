@@ -74,7 +74,7 @@ Public Class PharmacyStore_CancelPurchaseOrder
             End If
 
         Catch ex1 As Exception
-            _GenFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex1.Message & " Exception Path : " & Context.Current.Request.RawUrl & "", ex1, "", "")
+            _GenFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex1.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl & "", ex1, "", "")
             _GenFun.RunScript(Me, "ShowError('Warning','" & HttpUtility.JavaScriptStringEncode(ex1.Message) & "')", False)
         End Try
     End Sub
@@ -143,7 +143,7 @@ Public Class PharmacyStore_CancelPurchaseOrder
                 _GenFun.RunScript(Me, "ShowError('Warning','Please select purchase orders')", False)
             End If
         Catch ex1 As Exception
-            _GenFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex1.Message & " Exception Path : " & Context.Current.Request.RawUrl & "", ex1, "", "")
+            _GenFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex1.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl & "", ex1, "", "")
             _GenFun.RunScript(Me, "ShowError('Warning','There is an Error')", False)
         End Try
 
